@@ -7,6 +7,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
     Public Class op_patientbilldetails_aspx
         Inherits Global.OP_TestBilled
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared _initialized As Boolean
         Private Shared _stringResource As Object
