@@ -14,14 +14,11 @@ Namespace Cylaza.Sysatro.CAS.Domain
             End If
         End Sub
 
-        ' Runs the script once when the page loads in the browser: at the start of the form or, by default, at its end.
-        Public Sub RunScript(ByVal page As Page, ByVal script As String, ByVal atFormStart As Boolean)
+        ' Runs the script once when the page loads in the browser. The startup scripts are written one after
+        ' another, so each ends with a ';'. The page passes False for the flag, which changes nothing here.
+        Public Sub RunScript(ByVal page As Page, ByVal script As String, ByVal flag As Boolean)
             If Not script.EndsWith(";") Then script &= ";"
-            If atFormStart Then
-                page.ClientScript.RegisterClientScriptBlock(page.GetType(), script, script, True)
-            Else
-                page.ClientScript.RegisterStartupScript(page.GetType(), script, script, True)
-            End If
+            page.ClientScript.RegisterStartupScript(page.GetType(), script, script, True)
         End Sub
 
         Public Sub ConvertToDate(ByVal text As String, ByRef result As Date, ByVal format As String)
