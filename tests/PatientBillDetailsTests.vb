@@ -10,6 +10,8 @@ Imports Xunit
 Public Class PatientBillDetailsTests
     Private Const Site As String = "http://127.0.0.1:8080"
     Private Const BillTime As String = "dd/MM/yyyy hh:mm:ss tt"
+    Private Shared ReadOnly ConnectionString As String =
+        XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "web.config"))...<add>.First(Function(a) a.@name = "CAS").@connectionString
     Private ReadOnly patient As String = "T" & Guid.NewGuid().ToString("N").Substring(0, 12)
 
     Private Shared Function PageUrl(ByVal ptNo As String) As String
@@ -17,8 +19,7 @@ Public Class PatientBillDetailsTests
     End Function
 
     Private Shared Sub AddBill(ByVal ptNo As String, ByVal billed As Date, ByVal test As String)
-        Dim config = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "web.config"))
-        Using con As New NpgsqlConnection(config...<add>.First(Function(a) a.@name = "CAS").@connectionString)
+        Using con As New NpgsqlConnection(ConnectionString)
             con.Open()
             Using cmd As New NpgsqlCommand("INSERT INTO testbill (pt_no, prddate, pdcdesc, prnqty, docname, mark) VALUES (@pt_no, @prddate, @pdcdesc, 1, 'Dr Test', 'Y')", con)
                 cmd.Parameters.AddWithValue("pt_no", ptNo)
