@@ -34,8 +34,6 @@ Partial Public Class OP_TestBilled
     End Sub
     Public Sub GetData()
         Try
-            Dim str As String = Me.txtfrom.Value
-            Dim str1 As String = Me.txtto.Value
             Dim fromdate As New Date
             Dim todate As New Date
             _genFun.ConvertToDate(Me.txtfrom.Value, fromdate, "dd/MM/yyyy")
